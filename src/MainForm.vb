@@ -122,7 +122,7 @@ Public Class MainForm
 
             Dim myHttpWebResponse As HttpWebResponse = Nothing
             Dim requestWriter As Stream = Nothing
-            Dim uri As Uri = New Uri("https://www.distributor.example/gatewayAdmin/GatewayClient")
+            Dim uri As Uri = New Uri(System.Configuration.ConfigurationManager.AppSettings("GatewayUrl"))
             Dim myHttpWebRequest As HttpWebRequest = CType(WebRequest.Create(uri), HttpWebRequest)
             myHttpWebRequest.Method = "POST"
             myHttpWebRequest.ContentType = "application/x-www-form-urlencoded"

@@ -10,7 +10,8 @@ Imports Xunit
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class MainFormTests
-    Const Port As Integer = 18765
+    Const Port As Integer = 18765 ' App.config points the gateway setting at this port
+    Private Shared ReadOnly responsePath As String = Path.GetTempPath() + "QuavatixResponse.xml"
 
     ' The probe goes through this proxy: stubs/Gateway when a test starts it, else nothing answers.
     Public Sub New()
@@ -66,6 +67,10 @@ Public Class MainFormTests
         Return CType(form.Controls(name), T)
     End Function
 
+    Private Shared Function Lines(ByVal form As MainForm, ByVal listBox As String) As IEnumerable(Of String)
+        Return Find(Of ListBox)(form, listBox).Items.Cast(Of String)
+    End Function
+
     <Fact>
     Public Sub OpeningAPoShowsItsHeaderAndLines()
         Using New StandIn
@@ -106,5 +111,52 @@ Public Class MainFormTests
             Assert.All({"TextBox1", "TextBox2", "TextBox3"}, Sub(n) Assert.Equal("", Find(Of TextBox)(form, n).Text))
             form.Close()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub SendShowsTheGatewaysConfirmation()
+        File.Delete(responsePath)
+        Using New StandIn
+            Dim form = Open("PO1001.xml")
+            Assert.Empty(Dialogs(Sub() Find(Of Button)(form, "btnSend").PerformClick()))
+            Assert.Equal({"Order Number  SO1001", "PO Number     PO1001", "Amount        83.78"}, Lines(form, "ListBox1").Skip(1))
+            Dim grid = Find(Of DataGridView)(form, "DataGridView1")
+            Assert.Equal({"HB-3820 40 0", "FW-0500 10 15", "ZZ-9999 0 3"}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells("ItemNumber").Value, r.Cells("ShipQty").Value, r.Cells("BackOrdQty").Value)))
+            Assert.Equal({"Sales Amount          78.30", "Total Special Charge  0.00", "Trade Discount Amount 0.00", "Sales Tax Amount      5.48"}, Lines(form, "ListBox2"))
+            Assert.True(File.Exists(responsePath))
+            form.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SendWithNoGatewayAsksForAManualOrder()
+        Dim form As MainForm
+        Using New StandIn
+            form = Open("PO1001.xml")
+        End Using
+        Assert.Equal({"Error! Please submit your order manually."}, Dialogs(Sub() Find(Of Button)(form, "btnSend").PerformClick()))
+        Assert.Empty(Lines(form, "ListBox1"))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Button1RedisplaysTheSavedResponse()
+        Dim form As MainForm
+        Using New StandIn
+            form = Open("PO1001.xml")
+        End Using
+        Dim saved = <response>
+                        <OrderHeader><Message>Saved</Message><CustomerID>C1</CustomerID><OrderNumber>SO7</OrderNumber><WarehouseID>W</WarehouseID><PONumber>PO7</PONumber><Amount>2.14</Amount></OrderHeader>
+                        <LineItemInfo><ItemNumber>A-1</ItemNumber><Description>D</Description><OrderQty>5</OrderQty><ShipQty>2</ShipQty><BackOrdQty>3</BackOrdQty><ActualSellPrice>1.00</ActualSellPrice><LineAmount>2.00</LineAmount><UnitOfMeasure>EA</UnitOfMeasure><ItemId>1</ItemId><WarehouseId>W</WarehouseId></LineItemInfo>
+                        <OrderTotal><SalesAmount>2.00</SalesAmount><TotalSpecialCharge>0.00</TotalSpecialCharge><TradeDiscountAmount>0.00</TradeDiscountAmount><SalesTaxAmount>0.14</SalesTaxAmount></OrderTotal>
+                    </response>
+        saved.Save(responsePath)
+        Dim button = Find(Of Button)(form, "Button1")
+        button.Visible = True
+        Assert.Empty(Dialogs(Sub() button.PerformClick()))
+        Assert.Equal({"Message       Saved", "Order Number  SO7", "PO Number     PO7", "Amount        2.14"}, Lines(form, "ListBox1"))
+        Assert.Equal("A-1", Assert.Single(Find(Of DataGridView)(form, "DataGridView1").Rows.Cast(Of DataGridViewRow)).Cells("ItemNumber").Value)
+        Assert.Equal({"Sales Amount          2.00", "Total Special Charge  0.00", "Trade Discount Amount 0.00", "Sales Tax Amount      0.14"}, Lines(form, "ListBox2"))
+        form.Close()
     End Sub
 End Class
