@@ -56,7 +56,8 @@ Module Gateway
             Dim ordered As Decimal = Decimal.Parse(line.<OrderQty>.Value, CultureInfo.InvariantCulture)
             Dim shipped As Decimal = Math.Min(Decimal.Parse(item(5), CultureInfo.InvariantCulture), ordered)
             Dim price As Decimal = Decimal.Parse(item(4), CultureInfo.InvariantCulture)
-            sales += shipped * price
+            Dim amount As Decimal = shipped * price
+            sales += amount
             lines.Add(<LineItemInfo>
                           <ItemNumber><%= item(0) %></ItemNumber>
                           <Description><%= item(2) %></Description>
@@ -64,7 +65,7 @@ Module Gateway
                           <ShipQty><%= shipped %></ShipQty>
                           <BackOrdQty><%= ordered - shipped %></BackOrdQty>
                           <ActualSellPrice><%= price %></ActualSellPrice>
-                          <LineAmount><%= shipped * price %></LineAmount>
+                          <LineAmount><%= amount %></LineAmount>
                           <UnitOfMeasure><%= item(3) %></UnitOfMeasure>
                           <ItemId><%= item(1) %></ItemId>
                           <WarehouseId><%= line.<WarehouseId>.Value %></WarehouseId>
