@@ -39,13 +39,12 @@ Public Class MainForm
         'Read in xml as dataset and bind LineItemInfo table to datagrid 
         Dim tpath As String = System.IO.Path.GetTempPath()
         Dim cmdArgs As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Application.CommandLineArgs
-        ' The first command-line argument is the PO file name, taken relative to the temp folder.
-        ' With no argument this throws before the Try below is reached.
-        Dim poNum As String = cmdArgs(0)
-        ' GetTempPath returns a path ending in a separator, so plain concatenation yields a valid
-        ' file path.
-        Dim fpath As String = tpath + poNum
         Try
+            ' The first command-line argument is the PO file name, taken relative to the temp folder.
+            Dim poNum As String = cmdArgs(0)
+            ' GetTempPath returns a path ending in a separator, so plain concatenation yields a valid
+            ' file path.
+            Dim fpath As String = tpath + poNum
 
             Dim poXML As DataSet = New DataSet
             poXML.ReadXml(fpath)
@@ -109,14 +108,13 @@ Public Class MainForm
     Private Sub sendQuavatix()
         Dim tpath As String = System.IO.Path.GetTempPath()
         Dim cmdArgs As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Application.CommandLineArgs
-        Dim poNum As String = cmdArgs(0)
-        Dim fpath As String = tpath + poNum
-        ' Fixed name, so each send overwrites the previous response, and the hidden Button1
-        ' reloads this same file.
-        Dim respath As String = tpath + "QuavatixResponse.xml"
-
-
         Try
+            Dim poNum As String = cmdArgs(0)
+            Dim fpath As String = tpath + poNum
+            ' Fixed name, so each send overwrites the previous response, and the hidden Button1
+            ' reloads this same file.
+            Dim respath As String = tpath + "QuavatixResponse.xml"
+
 
             'Create the post request and send
 
@@ -132,10 +130,10 @@ Public Class MainForm
             Dim fin As String = "&SubscriberID=YOUR_SUBSCRIBER_ID&SubscriberPassword=YOUR_SUBSCRIBER_PASSWORD&TransactionName=CreateOrder"
             Dim strB As StringBuilder = New StringBuilder
             strB.Append(beg)
-            ' Line breaks and tabs are stripped so the XML travels as one field value. Empty
+            ' Line breaks and tabs are stripped and the XML is URL-encoded, so it travels as one field value. Empty
             ' WebUserID and WebProcessID elements are written as explicit open/close pairs, "^"
             ' becomes a space, and the request element's start and end tags are rewritten.
-            strB.Append(My.Computer.FileSystem.ReadAllText(fpath).Replace(vbCrLf, "").Replace(vbCrLf, "").Replace(vbTab, "").Replace("<WebUserID />", "<WebUserID></WebUserID>").Replace("<WebProcessID />", "<WebProcessID></WebProcessID>").Replace("^", " ").Replace("</requestname=""CreateOrder"">", "</request>").Replace("<requestname=""CreateOrder"">", "<request name=""CreateOrder"">"))
+            strB.Append(WebUtility.UrlEncode(My.Computer.FileSystem.ReadAllText(fpath).Replace(vbCr, "").Replace(vbLf, "").Replace(vbTab, "").Replace("<WebUserID />", "<WebUserID></WebUserID>").Replace("<WebProcessID />", "<WebProcessID></WebProcessID>").Replace("^", " ").Replace("</requestname=""CreateOrder"">", "</request>").Replace("<requestname=""CreateOrder"">", "<request name=""CreateOrder"">")))
             strB.Append(fin)
 
             ' ContentLength must be the UTF-8 byte count, not the character count. For example,
@@ -166,7 +164,7 @@ Public Class MainForm
                     myHttpWebResponse.Close()
                 End If
             End Try
-        Catch exp As System.Net.WebException
+        Catch exp As Exception
             MsgBox("Error! Please submit your order manually.", MsgBoxStyle.Information, "Purchase Order '")
         End Try
     End Sub

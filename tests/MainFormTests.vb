@@ -109,6 +109,7 @@ Public Class MainFormTests
             Dim seen = Dialogs(Sub() form = Open("NoSuchPO.xml"))
             Assert.Contains("NoSuchPO.xml", Assert.Single(seen))
             Assert.All({"TextBox1", "TextBox2", "TextBox3"}, Sub(n) Assert.Equal("", Find(Of TextBox)(form, n).Text))
+            Assert.Equal({"Error! Please submit your order manually."}, Dialogs(Sub() Find(Of Button)(form, "btnSend").PerformClick()))
             form.Close()
         End Using
     End Sub
@@ -124,6 +125,12 @@ Public Class MainFormTests
             Assert.Equal({"HB-3820 40 0", "FW-0500 10 15", "ZZ-9999 0 3"}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells("ItemNumber").Value, r.Cells("ShipQty").Value, r.Cells("BackOrdQty").Value)))
             Assert.Equal({"Sales Amount          78.30", "Total Special Charge  0.00", "Trade Discount Amount 0.00", "Sales Tax Amount      5.48"}, Lines(form, "ListBox2"))
             Assert.True(File.Exists(responsePath))
+            form.Close()
+            ' Signs that mean something in a form body reach the gateway as written.
+            File.WriteAllText(Path.GetTempPath() + "PO1002.xml", File.ReadAllText(Path.GetTempPath() + "PO1001.xml").Replace(">PO1001<", ">PO+1 &amp; 2%<"))
+            form = Open("PO1002.xml")
+            Assert.Empty(Dialogs(Sub() Find(Of Button)(form, "btnSend").PerformClick()))
+            Assert.Contains("PO Number     PO+1 & 2%", Lines(form, "ListBox1"))
             form.Close()
         End Using
     End Sub

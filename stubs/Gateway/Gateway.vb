@@ -21,15 +21,13 @@ Module Gateway
             Dim answer As String = "<html><body>Online</body></html>"
             context.Response.ContentType = "text/html"
             If context.Request.HttpMethod = "POST" AndAlso context.Request.Url.AbsolutePath = "/gatewayAdmin/GatewayClient" Then
-                ' The order XML travels unencoded in Data, between "Data=" and "&SubscriberID=".
-                Dim body As String = New StreamReader(context.Request.InputStream).ReadToEnd()
-                Dim dataStart As Integer = body.IndexOf("Data=") + 5
-                Dim dataEnd As Integer = body.IndexOf("&SubscriberID=")
-                If dataEnd < 0 OrElse Not body.Substring(dataEnd).Split("&"c).Contains("TransactionName=CreateOrder") Then
+                ' A URL-encoded form; the order XML travels in its Data field.
+                Dim form = System.Web.HttpUtility.ParseQueryString(New StreamReader(context.Request.InputStream).ReadToEnd())
+                If form("TransactionName") <> "CreateOrder" Then
                     context.Response.StatusCode = 400
                     answer = "Unknown transaction"
                 Else
-                    answer = CreateOrder(XElement.Parse(body.Substring(dataStart, dataEnd - dataStart))).ToString()
+                    answer = CreateOrder(XElement.Parse(form("Data"))).ToString()
                     context.Response.ContentType = "text/xml"
                 End If
             End If
