@@ -294,7 +294,6 @@ Public Class MainForm
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim tpath As String = System.IO.Path.GetTempPath()
-        Dim cmdArgs As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Application.CommandLineArgs
         Dim respath As String = tpath + "QuavatixResponse.xml"
         loadResponse(respath)
     End Sub
