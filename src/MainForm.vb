@@ -90,7 +90,7 @@ Public Class MainForm
 
             End With
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -283,7 +283,7 @@ Public Class MainForm
             ListBox2.Items.Add("Trade Discount Amount " + crdResp.Tables("OrderTotal").Rows(0).Item(2).ToString)
             ListBox2.Items.Add("Sales Tax Amount      " + crdResp.Tables("OrderTotal").Rows(0).Item(3).ToString)
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
