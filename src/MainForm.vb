@@ -3,7 +3,7 @@ Imports System.Text
 Imports System.Xml
 Imports System.Net
 Public Class MainForm
-    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         If CheckForInternetConnection() = False Then
             Dim FrmErr As FrmErr = New FrmErr
